@@ -179,10 +179,11 @@ Module Main
                 End Select
                 System.Windows.Forms.Application.DoEvents()
                 Dim S2 As String = ClipStr.ToString()
-                ' Clipboard.SetText throws on an empty string. Help and Settings leave the builder
-                ' empty, so they never touch the clipboard.
+                ' Nothing empty is placed on the clipboard. Help and Settings leave the builder
+                ' empty, so they never touch the clipboard. The text is placed with copy, so it
+                ' stays on the clipboard after the program ends.
                 If (Not String.IsNullOrEmpty(S2)) Then
-                    System.Windows.Forms.Clipboard.SetText(S2)
+                    System.Windows.Forms.Clipboard.SetDataObject(S2, True)
                 End If
             Else
                 ' Started with no arguments, the program shows Form1 and copies nothing.
