@@ -107,7 +107,7 @@ Module readwriteinifile
             sBuffer.Length = 8192
             i = GetPrivateProfileString(SectionName, KeyName, DefaultValue, sBuffer, sBuffer.Length, full)
             If i > 0 Then
-                s = sBuffer.ToString
+                s = sBuffer.ToString(0, i)
                 s = s.Trim
                 Return s
             End If

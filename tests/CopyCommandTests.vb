@@ -13,6 +13,19 @@ Public Class CopyCommandTests
         Assert.Equal(expected.Replace("|", Environment.NewLine), Clipboard())
     End Sub
 
+    <Fact>
+    Sub BothSettingsOnQuoteTheItemsOnOneLine()
+        readwriteinifile.WriteIniFile("settings.ini", "settings", "CheckPlaceQuate", "True")
+        readwriteinifile.WriteIniFile("settings.ini", "settings", "CheckCopysingleLine", "True")
+        Try
+            Start(Paths & "CopyFileNames")
+            Assert.Equal("""a.txt"",""b.tar.gz""", Clipboard())
+        Finally
+            readwriteinifile.WriteIniFile("settings.ini", "settings", "CheckPlaceQuate", "False")
+            readwriteinifile.WriteIniFile("settings.ini", "settings", "CheckCopysingleLine", "False")
+        End Try
+    End Sub
+
     <Theory>
     <InlineData("/tmp/d/a.txt DoNothing")>
     <InlineData("/tmp/d/a.txt")>
