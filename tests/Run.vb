@@ -5,6 +5,7 @@
 ''' </summary>
 Friend Module Run
     Friend ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+    Friend ReadOnly ProgramFolder As String = IO.Path.Combine(Root, "src/bin/Debug/net48")
 
     ''' <summary>
     ''' Starts the program with the README's start command, as Explorer starts it, and returns what
