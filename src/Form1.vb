@@ -32,9 +32,9 @@ Public Class Form1
                 Dim defaultBrowserPath As String = GetSystemDefaultWebBrowserPath()
 
                 If IO.File.Exists(defaultBrowserPath) Then
-                    ' The browser path is quoted so spaces in its folder still work, and the URL
-                    ' is quoted so it arrives as one argument.
-                    Process.Start(String.Format("""{0}""", defaultBrowserPath), """" & url & """")
+                    ' The URL is quoted so it arrives as one argument. The browser path is the file
+                    ' to start, which needs no quotes even with spaces in its folder.
+                    Process.Start(defaultBrowserPath, """" & url & """")
                 Else
                     ' When no browser executable is found on disk, for instance because the lookup
                     ' returned an empty string, Internet Explorer opens the URL instead.
