@@ -50,7 +50,7 @@ Public Class CustomInstaller
     End Sub
 
     Private Sub CustomInstaller_AfterRollback(sender As Object, e As InstallEventArgs) Handles Me.AfterRollback
-        contextmenuinstall()
+        contextmenuUninstall()
     End Sub
 
     Private Sub CustomInstaller_AfterUninstall(sender As Object, e As InstallEventArgs) Handles Me.AfterUninstall

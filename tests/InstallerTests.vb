@@ -46,13 +46,13 @@ Public Class InstallerTests
     End Class
 
     <Fact>
-    Sub RollbackInstallsAgain()
+    Sub RollbackRemovesWhatInstallAdded()
         Dim installedConfig = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CustomInstaller).Assembly.Location), "CopyFilePathsContextmenu.config.xml")
-        IO.File.Delete(installedConfig)
         Using installer As New RolledBackInstaller()
+            installer.Install(New Hashtable())
+            Assert.True(IO.File.Exists(installedConfig))
             installer.RollBack()
         End Using
-        Assert.Contains("""Copy Full Paths""", IO.File.ReadAllText(installedConfig))
-        IO.File.Delete(installedConfig)
+        Assert.False(IO.File.Exists(installedConfig))
     End Sub
 End Class
