@@ -114,7 +114,7 @@ Class ContextMenuClass
         ' Explorer replaces %L with the long path of the clicked item. The quotes keep paths with
         ' spaces as one argument, so C:\Tools\cp.exe gives "C:\Tools\cp.exe" "%L".
         Dim cmdString As String = """" & exePath & """ ""%L"""
-        Dim iconstr As String = """" & iconPath & """"
+        Dim iconstr As String = If(File.Exists(iconPath), """" & iconPath & """", iconPath)
 
         '********************************************************************************************************
         ' this adds a CPYTOCLIP shortcut to win explorer context menu for ALL FILES

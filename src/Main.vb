@@ -149,8 +149,8 @@ Module Main
                             Dim FullPath As String = UserFiles.Item(i)
                             ' Trimming and re-adding gives exactly one trailing backslash.
                             ' Example: C:\Dir\file.txt gives C:\Dir\, and C:\file.txt gives C:\
-                            ' (not C:\\).
-                            Dim FileNames As String = System.IO.Path.GetDirectoryName(FullPath).TrimEnd(New Char() {"\"c}) & "\"
+                            ' (not C:\\). A root such as C:\ has no parent and gives itself.
+                            Dim FileNames As String = If(System.IO.Path.GetDirectoryName(FullPath), FullPath).TrimEnd(New Char() {"\"c}) & "\"
                             If (i < UserFiles.Count - 2) Then
                                 ClipStr.Append(String.Format(PlaceWithQuate, FileNames)).Append(NewLineCharacter)
                             Else

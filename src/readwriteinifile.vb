@@ -140,6 +140,8 @@ Module readwriteinifile
         Else
             Return DefaultValue
         End If
+        ' A number beyond the Integer range cannot be read and falls back to DefaultValue too.
+        Return DefaultValue
 
     End Function
     Public Function ReadIniFileBoolean(ByVal justFileNameOrFullName As String, ByVal SectionName As String, ByVal KeyName As String, ByVal DefaultValue As Boolean) As Boolean
@@ -165,6 +167,7 @@ Module readwriteinifile
         Else
             Return DefaultValue
         End If
+        Return DefaultValue
 
     End Function
 
