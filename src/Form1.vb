@@ -95,26 +95,23 @@ Public Class Form1
         ' box simply stays empty.
         On Error Resume Next ' turn off exception , important
 
-        ' getting assembly path of program
-        Dim executableBaseName As String = IO.Path.GetDirectoryName(Main.GetGetExecutingAssemblyName()) & "\"
-
         ' loading image into the Picture box
         PictureBox1.Image = Image.FromFile(appPath & "tips.gif")
 
         ' assigning colour
         Me.BackColor = Color.WhiteSmoke
 
-        ' applying widows language
+        ' applying windows language
         If Main.isTR() Then
             ' Check if windows Language is in TURKISH then translate it
-            btnSettings.Text = "Tercihler"  ' Button 1 change text to TURKISH
+            btnSettings.Text = "Tercihler"  ' settings button text in Turkish
         End If
     End Sub
 
     ''' <summary>
     ''' Setting Button Click
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles btnSettings.Click
+    Private Sub btnSettings_Click(sender As System.Object, e As System.EventArgs) Handles btnSettings.Click
         On Error Resume Next ' turn off exception , important
         frmSettings.ShowDialog()  ' show the form settings
         ' ShowDialog blocks, so this window closes only after the settings dialog is closed.

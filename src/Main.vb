@@ -30,7 +30,7 @@ Module Main
         End Try
     End Function
 
-    Function GetGetExecutingAssemblyName() As String
+    Function GetExecutingAssemblyName() As String
         Return reflection.Assembly.GetExecutingAssembly.GetName.Name
     End Function
 
@@ -47,7 +47,7 @@ Module Main
             System.Windows.Forms.Application.EnableVisualStyles()
             ' This runs before any argument parsing, so a /u= argument ends the process before
             ' anything is copied.
-            CheckUninstalRequest()
+            CheckUninstallRequest()
 
 
             Dim CommandList As New List(Of String)
@@ -117,31 +117,31 @@ Module Main
                     Case "CopyFileNames"
                         For i As Integer = 0 To UserFiles.Count - 2
                             Dim FullPath As String = UserFiles.Item(i)
-                            Dim FileNames As String = System.IO.Path.GetFileName(FullPath)
+                            Dim FileName As String = System.IO.Path.GetFileName(FullPath)
                             If (i < UserFiles.Count - 2) Then
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames)).Append(NewLineCharacter)
+                                ClipStr.Append(String.Format(PlaceWithQuate, FileName)).Append(NewLineCharacter)
                             Else
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames))
+                                ClipStr.Append(String.Format(PlaceWithQuate, FileName))
                             End If
                         Next
                     Case "CopyJustFileNames"
                         For i As Integer = 0 To UserFiles.Count - 2
                             Dim FullPath As String = UserFiles.Item(i)
-                            Dim FileNames As String = System.IO.Path.GetFileNameWithoutExtension(FullPath)
+                            Dim FileName As String = System.IO.Path.GetFileNameWithoutExtension(FullPath)
                             If (i < UserFiles.Count - 2) Then
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames)).Append(NewLineCharacter)
+                                ClipStr.Append(String.Format(PlaceWithQuate, FileName)).Append(NewLineCharacter)
                             Else
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames))
+                                ClipStr.Append(String.Format(PlaceWithQuate, FileName))
                             End If
                         Next
                     Case "CopyExtension"
                         For i As Integer = 0 To UserFiles.Count - 2
                             Dim FullPath As String = UserFiles.Item(i)
-                            Dim FileNames As String = System.IO.Path.GetExtension(FullPath)
+                            Dim Extension As String = System.IO.Path.GetExtension(FullPath)
                             If (i < UserFiles.Count - 2) Then
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames)).Append(NewLineCharacter)
+                                ClipStr.Append(String.Format(PlaceWithQuate, Extension)).Append(NewLineCharacter)
                             Else
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames))
+                                ClipStr.Append(String.Format(PlaceWithQuate, Extension))
                             End If
                         Next
                     Case "CopyParentFolderPath"
@@ -150,11 +150,11 @@ Module Main
                             ' Trimming and re-adding gives exactly one trailing backslash.
                             ' Example: C:\Dir\file.txt gives C:\Dir\, and C:\file.txt gives C:\
                             ' (not C:\\). A root such as C:\ has no parent and gives itself.
-                            Dim FileNames As String = If(System.IO.Path.GetDirectoryName(FullPath), FullPath).TrimEnd(New Char() {"\"c}) & "\"
+                            Dim ParentFolderPath As String = If(System.IO.Path.GetDirectoryName(FullPath), FullPath).TrimEnd(New Char() {"\"c}) & "\"
                             If (i < UserFiles.Count - 2) Then
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames)).Append(NewLineCharacter)
+                                ClipStr.Append(String.Format(PlaceWithQuate, ParentFolderPath)).Append(NewLineCharacter)
                             Else
-                                ClipStr.Append(String.Format(PlaceWithQuate, FileNames))
+                                ClipStr.Append(String.Format(PlaceWithQuate, ParentFolderPath))
                             End If
                         Next
 
@@ -165,11 +165,11 @@ Module Main
                     Case "UNINSTALL"
                         ' A .lnk shortcut opens only through the shell, which is why
                         ' UseShellExecute is set.
-                        Dim MsicexecFullPat As String = System.Windows.Forms.Application.StartupPath & "\uninstall.lnk"
+                        Dim UninstallLinkPath As String = System.Windows.Forms.Application.StartupPath & "\uninstall.lnk"
                         Using P As New Process
                             P.StartInfo.UseShellExecute = True
                             P.StartInfo.WorkingDirectory = System.Windows.Forms.Application.StartupPath
-                            P.StartInfo.FileName = MsicexecFullPat
+                            P.StartInfo.FileName = UninstallLinkPath
                             P.Start()
                             System.Windows.Forms.Application.DoEvents()
                         End Using
@@ -178,12 +178,12 @@ Module Main
                         Return
                 End Select
                 System.Windows.Forms.Application.DoEvents()
-                Dim S2 As String = ClipStr.ToString()
+                Dim ClipText As String = ClipStr.ToString()
                 ' Nothing empty is placed on the clipboard. Help and Settings leave the builder
                 ' empty, so they never touch the clipboard. The text is placed with copy, so it
                 ' stays on the clipboard after the program ends.
-                If (Not String.IsNullOrEmpty(S2)) Then
-                    System.Windows.Forms.Clipboard.SetDataObject(S2, True)
+                If (Not String.IsNullOrEmpty(ClipText)) Then
+                    System.Windows.Forms.Clipboard.SetDataObject(ClipText, True)
                 End If
             Else
                 ' Started with no arguments, the program shows Form1 and copies nothing.
@@ -224,7 +224,7 @@ Module Main
         End If
     End Function
 
-    Sub CheckUninstalRequest()
+    Sub CheckUninstallRequest()
 
         Dim args() As String = Environment.GetCommandLineArgs()
         For Each arg As String In args
