@@ -16,7 +16,7 @@ Public Class frmSettings
     Private Sub frmSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         On Error Resume Next  ' turn off exception , important
 
-        ' Enable application css to visual studio form
+        ' Enable visual styles
         Application.EnableVisualStyles()
 
         ' set form colour
@@ -59,16 +59,16 @@ Public Class frmSettings
     Private Sub previewSettings()
         On Error Resume Next ' turn off exception , important
 
-        ' seperator between path in one single line
-        Dim seperator As String = Environment.NewLine
+        ' separator between the paths
+        Dim separator As String = Environment.NewLine
 
-        ' format of the each path i.e., "Path1" . in single quatre
+        ' format of each path, e.g. Path1 or "Path1"
         Dim pathformat As String = "{0}"
 
-        ' if user selects single line copy then use comma seperator
-        If CheckCopysingleLine.Checked Then seperator = ","
+        ' if user selects single line copy then use comma separator
+        If CheckCopysingleLine.Checked Then separator = ","
 
-        ' if user want path in doblue quatre
+        ' if user wants paths in double quotes
         If CheckPlaceQuate.Checked Then pathformat = """{0}"""
 
         ' preview variable
@@ -80,7 +80,7 @@ Public Class frmSettings
         For i As Integer = 0 To samplePaths.Count - 1
             Dim path As String = samplePaths(i)
             If i < samplePaths.Count - 1 Then
-                preview = preview & String.Format(pathformat, path) & seperator
+                preview = preview & String.Format(pathformat, path) & separator
             Else : preview = preview & String.Format(pathformat, path)
             End If
 

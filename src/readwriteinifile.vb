@@ -50,17 +50,17 @@ Module readwriteinifile
 
     Private Function AppDataOrStartupPath() As String
 
-        If AppDataOrStartupPath_ <> "" = True Then
+        If AppDataOrStartupPath_ <> "" Then
             Return AppDataOrStartupPath_
         End If
 
-        Dim fb As String = AppDataUser() & Main.Application_ProductName & "\"
+        Dim folder As String = AppDataUser() & Main.Application_ProductName & "\"
         Try
 
             ' Failure to create the folder is ignored. Later reads then fall back to their
             ' defaults.
-            If Directory.Exists(fb) = False Then
-                IO.Directory.CreateDirectory(fb)
+            If Directory.Exists(folder) = False Then
+                IO.Directory.CreateDirectory(folder)
             End If
         Catch ex As Exception
 
@@ -69,12 +69,12 @@ Module readwriteinifile
         ' With a debugger attached, the settings come from the program folder instead of the
         ' user's data folder.
         If isDebug() Then
-            fb = Application.StartupPath.Trim("\"c) & "\"
+            folder = Application.StartupPath.Trim("\"c) & "\"
         End If
 
-        AppDataOrStartupPath_ = fb
+        AppDataOrStartupPath_ = folder
 
-        Return fb
+        Return folder
 
     End Function
 
@@ -135,7 +135,7 @@ Module readwriteinifile
                 Return DefaultValue
             End If
 
-            Return CInt(str)
+            Return i
 
         Else
             Return DefaultValue
@@ -147,7 +147,7 @@ Module readwriteinifile
     Public Function ReadIniFileBoolean(ByVal justFileNameOrFullName As String, ByVal SectionName As String, ByVal KeyName As String, ByVal DefaultValue As Boolean) As Boolean
 
         On Error Resume Next
-        Dim str As String = Convert.ToString(ReadIniFile(justFileNameOrFullName, SectionName, KeyName, DefaultValue.ToString))
+        Dim str As String = ReadIniFile(justFileNameOrFullName, SectionName, KeyName, DefaultValue.ToString)
         If String.IsNullOrEmpty(str) Then
             Return DefaultValue
         End If
@@ -174,7 +174,7 @@ Module readwriteinifile
     ''' <summary>
     ''' Unlike the readers, this always writes under iniFolder. All errors are silently skipped.
     ''' </summary>
-    Public Sub WriteIniFile(ByVal justFileName As String, ByVal Section As String, ByVal Variable As String, ByVal Valuee As String)
+    Public Sub WriteIniFile(ByVal justFileName As String, ByVal Section As String, ByVal Variable As String, ByVal Value As String)
 
         On Error Resume Next
 
@@ -197,15 +197,14 @@ Module readwriteinifile
         Dim SetFile As New System.IO.FileInfo(iniFolder & justFileName)
         ' The read-only flag is cleared so the write is not refused.
         SetFile.IsReadOnly = False
-        WritePrivateProfileString(Section, Variable, Valuee, iniFolder & justFileName)
+        WritePrivateProfileString(Section, Variable, Value, iniFolder & justFileName)
     End Sub
 
 
     Private Sub CreateUnicodeFile(ByVal fname As String)
         Try
             Dim UniFile As New System.IO.StreamWriter(fname, True, System.Text.Encoding.Unicode)
-            Dim singz As String = "[Settings]"
-            UniFile.Write(singz)
+            UniFile.Write("[Settings]")
             UniFile.Close()
             UniFile = Nothing
         Catch ex As Exception

@@ -25,7 +25,6 @@ Public Class Registery
 
         Try
 
-            Dim keyName As String = regName
             Dim objKey As Microsoft.Win32.RegistryKey = Nothing
 
 
@@ -33,7 +32,7 @@ Public Class Registery
             If Environment.Is64BitOperatingSystem = False Then
 
                 baseKey32 = Microsoft.Win32.RegistryKey.OpenBaseKey(hkey, Microsoft.Win32.RegistryView.Registry32)
-                objKey = baseKey32.OpenSubKey(keyName, rWritable)
+                objKey = baseKey32.OpenSubKey(regName, rWritable)
 
 
                 Return objKey
@@ -47,10 +46,10 @@ Public Class Registery
 
                 ' Auto tries the 64-bit view first and uses the 32-bit view only when the key is
                 ' not found there.
-                objKey = baseKey64.OpenSubKey(keyName, rWritable)
+                objKey = baseKey64.OpenSubKey(regName, rWritable)
 
                 If objKey Is Nothing Then
-                    objKey = baseKey32.OpenSubKey(keyName, rWritable)
+                    objKey = baseKey32.OpenSubKey(regName, rWritable)
                 Else
                     If baseKey32 IsNot Nothing Then
                         baseKey32.Dispose()
@@ -59,11 +58,11 @@ Public Class Registery
 
 
             ElseIf regBitnes = RegisterBitnes.Bit32 Then
-                objKey = baseKey32.OpenSubKey(keyName, rWritable)
+                objKey = baseKey32.OpenSubKey(regName, rWritable)
                 If baseKey64 IsNot Nothing Then baseKey64.Dispose()
 
             ElseIf regBitnes = RegisterBitnes.Bit64 Then
-                objKey = baseKey64.OpenSubKey(keyName, rWritable)
+                objKey = baseKey64.OpenSubKey(regName, rWritable)
                 If baseKey32 IsNot Nothing Then baseKey32.Dispose()
             End If
 
@@ -88,7 +87,7 @@ Public Class Registery
     Public Shared Function OpenRegKey(ByVal hkey As Microsoft.Win32.RegistryHive, ByVal rWritable As Boolean, _
                                         Optional ByVal regBitnes As RegisterBitnes = RegisterBitnes.Auto) As Microsoft.Win32.RegistryKey
         ' An empty subkey name opens the hive root itself.
-        Return (OpenRegKey(hkey, "", rWritable, regBitnes))
+        Return OpenRegKey(hkey, "", rWritable, regBitnes)
 
     End Function
 
