@@ -109,8 +109,6 @@ Class ContextMenuClass
         If Not File.Exists(iconPath) Then iconPath = """" & exePath & """,0"
 
         Dim MenuTitle As String = Convert.ToString(IIf(isTR() = False, "Copy Path to Clipboard", "Yolunu Kopyala"))
-        Dim shortcutfilepath As String = AllFilesPath
-        Dim shortcutfolderpath As String = AllFoldersPath
         ' Explorer replaces %L with the long path of the clicked item. The quotes keep paths with
         ' spaces as one argument, so C:\Tools\cp.exe gives "C:\Tools\cp.exe" "%L".
         Dim cmdString As String = """" & exePath & """ ""%L"""
@@ -118,10 +116,10 @@ Class ContextMenuClass
 
         '********************************************************************************************************
         ' this adds a CPYTOCLIP shortcut to win explorer context menu for ALL FILES
-        AddContextMenu2WindowsExplorer(shortcutfilepath, MenuTitle, cmdString, iconstr)
+        AddContextMenu2WindowsExplorer(AllFilesPath, MenuTitle, cmdString, iconstr)
         ' *********************************************************************************************************
         ' this adds a CPYTOCLIP shortcut to win explorer context menu for FOLDERS
-        AddContextMenu2WindowsExplorer(shortcutfolderpath, MenuTitle, cmdString, iconstr)
+        AddContextMenu2WindowsExplorer(AllFoldersPath, MenuTitle, cmdString, iconstr)
 
         ' Notifies once, after both entries are written.
         SHChangeNotify()
