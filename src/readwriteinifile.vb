@@ -135,7 +135,7 @@ Module readwriteinifile
                 Return DefaultValue
             End If
 
-            Return i
+            Return CInt(str)
 
         Else
             Return DefaultValue

@@ -20,5 +20,7 @@ Public Class IniFileTests
         Assert.Equal(5, readwriteinifile.ReadIniFileInteger("rules.ini", "section", "number", 0, 10, 7))
         readwriteinifile.WriteIniFile("rules.ini", "section", "number", "15")
         Assert.Equal(7, readwriteinifile.ReadIniFileInteger("rules.ini", "section", "number", 0, 10, 7))
+        readwriteinifile.WriteIniFile("rules.ini", "section", "number", "99999999999")
+        Assert.Equal(7, readwriteinifile.ReadIniFileInteger("rules.ini", "section", "number", 0, 10, 7))
     End Sub
 End Class
